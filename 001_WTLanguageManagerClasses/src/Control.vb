@@ -446,11 +446,14 @@ Public Class Control
             ._HelpNavigator = Me._HelpNavigator
             ._HelpString = Me._HelpString
             Dim lctr As Control
-            For Each lctr In Me._Controls
-                ' Clone returns Object, so each result is converted back to Control when it is
-                ' added.
-                ._Controls.Add(lctr.Clone)
-            Next
+            If Me._Controls IsNot Nothing Then
+                ._Controls = New List(Of Control)
+                For Each lctr In Me._Controls
+                    ' Clone returns Object, so each result is converted back to Control when it is
+                    ' added.
+                    ._Controls.Add(lctr.Clone)
+                Next
+            End If
         End With
         Return lnew
     End Function
