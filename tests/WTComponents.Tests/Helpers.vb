@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Text
 Imports System.Threading
 
-' The forms share one display and one settings file, so the tests run one at a time.
+' The forms share one display and the feed one port, so the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Friend Module Helpers
