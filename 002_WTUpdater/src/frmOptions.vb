@@ -56,9 +56,9 @@ Public Class frmOptions
 
             'Assign the options the user gave me
             chkEnabledAutoUpdate.Checked = Options.IsAutoUpdate
-            ' NumericUpDown rejects values outside Minimum and Maximum, left at 0 and 100; a
-            ' larger interval throws and skips the enabling steps below.
-            txtDays.Value = Options.UpdateInterval
+            ' NumericUpDown rejects values outside Minimum and Maximum, left at 0 and 100, so the
+            ' interval is brought within them.
+            txtDays.Value = Math.Min(Math.Max(Options.UpdateInterval, txtDays.Minimum), txtDays.Maximum)
             ' Prompting shows checked only while automatic checks are on. Setting these Checked
             ' values fires the CheckedChanged handlers, which write back into Options.
             chkPromptBeforeCheck.Checked = (chkEnabledAutoUpdate.Checked = True AndAlso Options.IsPromptBeforeUpdateCheck = True)

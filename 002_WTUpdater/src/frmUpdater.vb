@@ -150,12 +150,12 @@ Public Class frmUpdater
             lVersionTest = New Version(lTest)
             lActualVersion = New Version(_Updater.Version)
 
-            If Val(lVersionTest.ToString.Replace(".", "")) > Val(lActualVersion.ToString.Replace(".", "")) Then
+            If lVersionTest > lActualVersion Then
                 mUpdateState = UPDATE_STATUS.US_NewVersion
             End If
 
             If (mUpdateState <> UPDATE_STATUS.US_NewVersion) Then
-                If Val(lVersionTest.ToString) = Val(lActualVersion.ToString) Then
+                If lVersionTest = lActualVersion Then
                     ' Both sides are whole days, so a feed dated the same day as the build is
                     ' not treated as newer.
                     If CLng(_Updater.BuildDate.Date.ToOADate) < CLng(lDateTest.Date.ToOADate) Then
@@ -164,9 +164,9 @@ Public Class frmUpdater
                 End If
             End If
         Catch ex As Exception
-            ' A response that is not XML is told apart by the exception's message text, not
-            ' its type, and is shown as "no update" instead of a connection error.
-            If ex.Message.Trim.ToUpper.Contains("DATA AT THE ROOT LEVEL IS INVALID") Then
+            ' A response that is not XML is told apart by the exception's type, and is shown as
+            ' "no update" instead of a connection error.
+            If TypeOf ex Is XmlException Then
                 mUpdateState = UPDATE_STATUS.US_NoFileExists
             Else
                 mUpdateState = UPDATE_STATUS.US_Error

@@ -95,10 +95,14 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub Options_RecordsAnErrorWithItsSource()
-        ' The days box takes at most 100.
-        Dim mForm As frmOptions = ShowOptions(New UpdaterOptions With {.UpdateInterval = 500})
+        ' Save and Close after the host took the options away.
+        Dim mForm As frmOptions = ShowOptions(New UpdaterOptions, Function(f)
+                                                                      f.Options = Nothing
+                                                                      Find(Of Button)(f, "btnApply").PerformClick()
+                                                                      Return True
+                                                                  End Function)
         Dim mLog As ErrorLog = mForm.ErrorReporting.ErrorLogs.Single()
-        Assert.Equal("WTUpdater.frmOptions.frmOptions_Load", mLog.SourceName)
+        Assert.Equal("WTUpdater.frmOptions.btnApply_Click", mLog.SourceName)
         Assert.NotEmpty(mLog.Error)
         Assert.True(Now.Subtract(mLog.ErrorDate).TotalMinutes < 1)
     End Sub
@@ -119,7 +123,7 @@ Public Class UpdaterTests
         ' The same version is new only when the feed is dated after the build's day.
         Assert.NotEmpty(Page(Check(Feed("1.0.0.0", "2026-12-02"))))
 
-        For Each mFeed As String In {Feed("1.0.0.0", "2026-12-01"), Feed("0.9.0.0", "2026-12-24")}
+        For Each mFeed As String In {Feed("1.0.0.0", "2026-12-01"), Feed("0.9.0.0", "2026-12-24"), Feed("0.9.10.0", "2026-12-24")}
             Dim mForm As frmUpdater = Check(mFeed)
             Assert.Empty(Page(mForm))
             Assert.Equal("No Update Found!", Find(Of Label)(mForm, "lblCheckingupdates").Text)
