@@ -354,7 +354,7 @@ Public Class Language
     ''' stop flag: it must be Nothing on entry, and the first match wins. The result is the
     ''' entry's Clone(), not the stored entry.
     ''' </summary>
-    Private Function FindControlInCollectionByName(ByRef vControls As List(Of Control), ByVal vControlName As String, ByRef vControl As Control) As Boolean
+    Private Sub FindControlInCollectionByName(ByRef vControls As List(Of Control), ByVal vControlName As String, ByRef vControl As Control)
         Try
             If vControls IsNot Nothing AndAlso Not String.IsNullOrEmpty(vControlName) AndAlso vControl Is Nothing Then
                 For Each mctrl As Control In vControls
@@ -373,7 +373,7 @@ Public Class Language
         Catch ex As Exception
             AddError(ex.Message, "Language.FindControlInCollectionByName")
         End Try
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Looks up the instance field named prefix plus name, public or not, ignoring case.
@@ -383,9 +383,9 @@ Public Class Language
     Public Function GetControlByName(ByVal vName As String, ByVal vCurrentControl As Windows.Forms.Control, Optional ByVal vPrefix As String = "_") As Object
         Dim mFieldValue As Object = Nothing
         Try
-            Dim mFieldAttributes As FieldInfo = vCurrentControl.GetType().GetField(vPrefix & vName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase)
-            If mFieldAttributes Is Nothing Then Return Nothing
-            mFieldValue = mFieldAttributes.GetValue(vCurrentControl)
+            Dim mFieldInfo As FieldInfo = vCurrentControl.GetType().GetField(vPrefix & vName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase)
+            If mFieldInfo Is Nothing Then Return Nothing
+            mFieldValue = mFieldInfo.GetValue(vCurrentControl)
         Catch ex As Exception
             AddError(ex.Message, "Language.GetControlByName")
         End Try
