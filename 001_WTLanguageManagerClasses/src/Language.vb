@@ -236,10 +236,9 @@ Public Class Language
                         ' The HelpProvider is read from field _HelpProvider1 of the form. If
                         ' that field holds another type, the cast throws and SetControls below
                         ' is skipped for this form.
-                        Dim mHelpProvider As Object = GetControlByName("HelpProvider1", vForm)
+                        Dim mHelpProvider As System.Windows.Forms.HelpProvider = GetControlByName("HelpProvider1", vForm)
                         If mHelpProvider IsNot Nothing Then
-                            Dim mHelprovider1 As System.Windows.Forms.HelpProvider = mHelpProvider
-                            mHelprovider1.SetShowHelp(vForm, mForm.ShowHelp)
+                            mHelpProvider.SetShowHelp(vForm, mForm.ShowHelp)
                             '///////////////////////////////////////////////
                             '// Add language dependent help file to helpprovider
                             '///////////////////////////////////////////////
@@ -248,11 +247,9 @@ Public Class Language
                             If Directory.Exists(mHelpFile) Then
                                 mHelpFile = Path.Combine(mHelpFile, mForm.HelpNamespace)
                                 If File.Exists(mHelpFile) Then
-                                    mHelprovider1.HelpNamespace = mHelpFile
+                                    mHelpProvider.HelpNamespace = mHelpFile
                                 End If
                             End If
-
-                            mHelprovider1 = Nothing
                         End If
                     End If
                     SetControls(vForm, mForm.Controls)
@@ -394,7 +391,7 @@ Public Class Language
 
     ''' <summary>
     ''' Applies each file entry to the field of the same name on vControl. mObject is Object, so
-    ''' AutoSize, Size, Location, Text and SetToolTip are late-bound and fail at run time when
+    ''' AutoSize, Size, Location and Text are late-bound and fail at run time when
     ''' the member is missing. Each section has its own Try, so one failing property does not
     ''' stop the others.
     ''' </summary>
@@ -500,12 +497,9 @@ Public Class Language
                                     ElseIf mPropToolTipText IsNot Nothing Then
                                         mPropToolTipText.SetValue(mObject, mControl.ToolTip, Nothing)
                                     Else
-                                        Dim mToolTip As Object = GetControlByName("ToolTip1", vControl.TopLevelControl)
+                                        Dim mToolTip As ToolTip = GetControlByName("ToolTip1", vControl.TopLevelControl)
                                         If mToolTip IsNot Nothing Then
-                                            mToolTip = CType(mToolTip, ToolTip)
-                                            If mToolTip IsNot Nothing Then
-                                                mToolTip.SetToolTip(mObject, mControl.ToolTip)
-                                            End If
+                                            mToolTip.SetToolTip(mObject, mControl.ToolTip)
                                         End If
                                     End If
                                 End If
@@ -518,14 +512,12 @@ Public Class Language
                                 ' The keyword, navigator, string and show flag are all
                                 ' overwritten, empty values included, from the file entry.
                                 If mControl.UseHelpProvider Then
-                                    Dim mHelpProv As Object = GetControlByName("HelpProvider1", vControl.TopLevelControl)
-                                    If mHelpProv IsNot Nothing Then
-                                        Dim mHelpProv1 As System.Windows.Forms.HelpProvider = mHelpProv
-                                        mHelpProv1.SetHelpKeyword(mObject, mControl.HelpKeyword)
-                                        mHelpProv1.SetHelpNavigator(mObject, mControl.HelpNavigator)
-                                        mHelpProv1.SetHelpString(mObject, mControl.HelpString)
-                                        mHelpProv1.SetShowHelp(mObject, mControl.ShowHelp)
-                                        mHelpProv1 = Nothing
+                                    Dim mHelpProvider As System.Windows.Forms.HelpProvider = GetControlByName("HelpProvider1", vControl.TopLevelControl)
+                                    If mHelpProvider IsNot Nothing Then
+                                        mHelpProvider.SetHelpKeyword(mObject, mControl.HelpKeyword)
+                                        mHelpProvider.SetHelpNavigator(mObject, mControl.HelpNavigator)
+                                        mHelpProvider.SetHelpString(mObject, mControl.HelpString)
+                                        mHelpProvider.SetShowHelp(mObject, mControl.ShowHelp)
                                     End If
                                 End If
                             Catch ex As Exception
