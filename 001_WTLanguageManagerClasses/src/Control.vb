@@ -310,99 +310,68 @@ Public Class Control
         Select Case _Type
             Case CONTROL_TYPES.CT_Button
                 ct = GetType(System.Windows.Forms.Button)
-                Exit Select
             Case CONTROL_TYPES.CT_CheckBox
                 ct = GetType(System.Windows.Forms.CheckBox)
-                Exit Select
             Case CONTROL_TYPES.CT_ComboBox
                 ct = GetType(System.Windows.Forms.ComboBox)
-                Exit Select
             Case CONTROL_TYPES.CT_ComboBoxItem
                 ct = GetType(System.Windows.Forms.ListViewItem)
-                Exit Select
             Case CONTROL_TYPES.CT_Control
                 ct = GetType(System.Windows.Forms.Control)
-                Exit Select
             Case CONTROL_TYPES.CT_DataGridView
                 ct = GetType(System.Windows.Forms.DataGridView)
-                Exit Select
             Case CONTROL_TYPES.CT_DataGridViewColumn
                 ct = GetType(System.Windows.Forms.DataGridViewColumn)
-                Exit Select
             Case CONTROL_TYPES.CT_Form
                 ct = GetType(System.Windows.Forms.Form)
-                Exit Select
             Case CONTROL_TYPES.CT_GroupBox
                 ct = GetType(System.Windows.Forms.GroupBox)
-                Exit Select
             Case CONTROL_TYPES.CT_Label
                 ct = GetType(System.Windows.Forms.Label)
-                Exit Select
             Case CONTROL_TYPES.CT_LinkLabel
                 ct = GetType(System.Windows.Forms.LinkLabel)
-                Exit Select
             Case CONTROL_TYPES.CT_RadioButton
                 ct = GetType(System.Windows.Forms.RadioButton)
-                Exit Select
             Case CONTROL_TYPES.CT_Textbox
                 ct = GetType(System.Windows.Forms.TextBox)
-                Exit Select
             Case CONTROL_TYPES.CT_ToolStripButton
                 ct = GetType(System.Windows.Forms.ToolStripButton)
-                Exit Select
             Case CONTROL_TYPES.CT_ToolStripSeparator
                 ct = GetType(System.Windows.Forms.ToolStripSeparator)
-                Exit Select
             Case CONTROL_TYPES.CT_MenuItem
                 ct = GetType(System.Windows.Forms.MenuStrip)
-                Exit Select
             Case CONTROL_TYPES.CT_ToolStrip
                 ct = GetType(System.Windows.Forms.ToolStrip)
-                Exit Select
             Case CONTROL_TYPES.CT_ToolStripItem
                 ct = GetType(System.Windows.Forms.ToolStripItem)
-                Exit Select
             Case CONTROL_TYPES.CT_MainMenu
                 ct = GetType(System.Windows.Forms.MainMenu)
-                Exit Select
             Case CONTROL_TYPES.CT_ContextMenu
                 ct = GetType(System.Windows.Forms.ContextMenu)
-                Exit Select
             Case CONTROL_TYPES.CT_StatusStrip
                 ct = GetType(System.Windows.Forms.StatusStrip)
-                Exit Select
             Case CONTROL_TYPES.CT_ToolStripStatusLabel
                 ct = GetType(System.Windows.Forms.ToolStripStatusLabel)
-                Exit Select
             Case CONTROL_TYPES.CT_Panel
                 ct = GetType(System.Windows.Forms.Panel)
-                Exit Select
             Case CONTROL_TYPES.CT_PictureBox
                 ct = GetType(System.Windows.Forms.PictureBox)
-                Exit Select
             Case CONTROL_TYPES.CT_DataGridViewTextBoxColumn
                 ct = GetType(System.Windows.Forms.DataGridViewTextBoxColumn)
-                Exit Select
             Case CONTROL_TYPES.CT_RichTextBox
                 ct = GetType(System.Windows.Forms.RichTextBox)
-                Exit Select
             Case CONTROL_TYPES.CT_TreeView
                 ct = GetType(System.Windows.Forms.TreeView)
-                Exit Select
             ' TreeListView and TreeListColumn have no Windows Forms type, so both fall back to
             ' the base Control type.
             Case CONTROL_TYPES.CT_TreeListView
                 ct = GetType(System.Windows.Forms.Control)
-                Exit Select
             Case CONTROL_TYPES.CT_TreeListColumn
                 ct = GetType(System.Windows.Forms.Control)
-                Exit Select
             Case CONTROL_TYPES.CT_SplitContainer
                 ct = GetType(System.Windows.Forms.SplitContainer)
-                Exit Select
             Case CONTROL_TYPES.CT_SplitterPanel
                 ct = GetType(System.Windows.Forms.SplitterPanel)
-                Exit Select
             ' Reached only by numbers outside the enum, for example an integer converted to
             ' CONTROL_TYPES.
             Case Else
