@@ -16,8 +16,6 @@ Public Class frmUpdater
 
     Private mXMLDoc As XmlDocument = Nothing
     Private mUpdateState As UPDATE_STATUS = UPDATE_STATUS.US_NoUpdates
-    Private mError As String = ""
-    Private URL As String = ""
 
     Private _Updater As UpdaterLib.Updater
     Private _ErrorReporting As Errors.ErrorReporting = Nothing
@@ -260,8 +258,6 @@ Public Class frmUpdater
             mXMLDoc = Nothing
             bgUpdateChecker.RunWorkerAsync(lUpdateURL)
         Catch ex As Exception
-        Finally
-
         End Try
     End Sub
 
@@ -303,7 +299,6 @@ Public Class frmUpdater
                 vImage.Save(lMem, Imaging.ImageFormat.Png)
                 lsBase64 = System.Convert.ToBase64String(lMem.ToArray())
                 lMem.Dispose()
-                lMem.Close()
             End If
         Catch ex As Exception
             _ErrorReporting.AddError(ex.Message, "WTUpdater.frmUpdater.GetImageBase64String")
